@@ -1,5 +1,8 @@
 Partial Module ModData
 
+    Public idicstring() As String
+    Public g_maxidicstring As Integer
+
     ''' <summary>
     ''' Fills the shared idicstring table with 1,053 entries and sets g_maxidicstring to that count.
     ''' The levels used across the table are 1.00, 2.00, 3.00, 4.00, 5.00 and 7.00. Entries follow
@@ -346,7 +349,7 @@ Partial Module ModData
         idicstring(303) = "7.00,on the contrary"
         idicstring(304) = "4.00,at times"
         idicstring(305) = "4.00,but for"
-        idicstring(306) = "7.00,in a sence"
+        idicstring(306) = "7.00,in a sense"
         idicstring(307) = "4.00,from time to time"
         idicstring(308) = "2.00,as for"
         idicstring(309) = "2.00,a bit"
@@ -439,7 +442,7 @@ Partial Module ModData
         idicstring(393) = "7.00,settle * down"
         idicstring(394) = "1.00,stand * up"
         idicstring(395) = "5.00,make * a decision"
-        idicstring(396) = "7.00,confime * to"
+        idicstring(396) = "7.00,confine * to"
         idicstring(397) = "7.00,enjoy * oneself"
         idicstring(398) = "3.00,care * about"
         idicstring(399) = "5.00,escape * from"
@@ -561,7 +564,7 @@ Partial Module ModData
         idicstring(515) = "1.00,hold * on"
         idicstring(516) = "7.00,put * back"
         idicstring(517) = "7.00,ring * up"
-        idicstring(518) = "7.00,shake * hands width"
+        idicstring(518) = "7.00,shake * hands with"
         ' This phrase and level also appear at index 23, so phrases in the table are not unique.
         ' Both copies carry 2.00, so either copy gives the same level. The same holds for "come *
         ' on" at 336 and 460, "take * off" at 39 and 878, and "for good and all" at 911 and 912.
@@ -601,7 +604,7 @@ Partial Module ModData
         idicstring(552) = "7.00,no sooner * than"
         idicstring(553) = "7.00,in so far as"
         idicstring(554) = "4.00,ever since"
-        idicstring(555) = "7.00,as meny"
+        idicstring(555) = "7.00,as many"
         idicstring(556) = "2.00,the other day"
         idicstring(557) = "7.00,to begin with"
         idicstring(558) = "4.00,to * surprise"
@@ -822,7 +825,7 @@ Partial Module ModData
         idicstring(773) = "5.00,deal * in"
         idicstring(774) = "1.00,fall * on"
         idicstring(775) = "7.00,fall * upon"
-        idicstring(776) = "7.00,fiil * up"
+        idicstring(776) = "7.00,fill * up"
         idicstring(777) = "1.00,get * at"
         idicstring(778) = "5.00,keep * away from"
         idicstring(779) = "2.00,look * in"
@@ -866,13 +869,13 @@ Partial Module ModData
         idicstring(817) = "7.00,resort * to"
         idicstring(818) = "7.00,indulge * in"
         idicstring(819) = "1.00,leave * school"
-        idicstring(820) = "7.00,make * atrip"
+        idicstring(820) = "7.00,make * a trip"
         idicstring(821) = "7.00,drop * in on"
         idicstring(822) = "5.00,make * room for"
         idicstring(823) = "7.00,be * married to"
         idicstring(824) = "4.00,pass * for"
         idicstring(825) = "7.00,be * noted for"
-        idicstring(826) = "7.00,take * alook at"
+        idicstring(826) = "7.00,take * a look at"
         idicstring(827) = "5.00,take * a trip"
         idicstring(828) = "5.00,agree * on"
         idicstring(829) = "7.00,agree * upon"
@@ -981,7 +984,7 @@ Partial Module ModData
         idicstring(932) = "7.00,at a distance"
         idicstring(933) = "7.00,be indispensable to"
         idicstring(934) = "7.00,all at once"
-        idicstring(935) = "7.00,be distince from"
+        idicstring(935) = "7.00,be distinct from"
         idicstring(936) = "7.00,let alone"
         idicstring(937) = "7.00,all the more"
         idicstring(938) = "7.00,out of the question"

@@ -407,7 +407,7 @@ ERR0:
         g_histdisp = 2           '2:表とグラフを表示
         g_histvarselect = varno
         ' A mean below 1.8 gives 1 and below 2.2 gives 2. Otherwise the result is Int(mean + 1),
-        ' so a mean of 3.4 gives 4.
+        ' so a mean of 3.4 gives 4, and at most 6, the last year of g_senfreq.
         If mean_myval < 1.8 Then
             g_histyear = 1
         ElseIf mean_myval < 2.2 Then
@@ -415,6 +415,7 @@ ERR0:
         Else
             g_histyear = Int(mean_myval + 1)
         End If
+        If g_histyear > 6 Then g_histyear = 6
         If Not IsNothing(g_frmResultGraph) Then
             g_frmResultGraph.Dispose()
         End If
@@ -567,7 +568,7 @@ ERR0:
         s_symbol(0) = "DIFF"   '計算に使う要素以外の記号があればここで設定
         ' The expression is prepared once. set_param then fills DIFF into a fresh copy for each
         ' sentence.
-        soriginal = set_exp2(soriginal)
+        soriginal = set_exp(soriginal)
         st = soriginal
 
         'set difficulty
