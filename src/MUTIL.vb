@@ -16,9 +16,9 @@ Module Mutil
     Public Const G_MAXNO = 30000
 
     ''' <summary>
-    ''' Starts at 0. gamma, igen_vector2, dec_to_frac and repdecimal compare against it.
+    ''' Tolerance that gamma, igen_vector2, dec_to_frac and repdecimal compare against.
     ''' </summary>
-    Public g_err0 As Double
+    Public g_err0 As Double = 0.0000000001
 
     Private sp As Integer
     Private op_number As Integer

@@ -59,7 +59,7 @@ Partial Class frmResultGrid2
         DataGridViewCellStyle789.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.grdData.RowHeadersDefaultCellStyle = DataGridViewCellStyle789
         Me.grdData.RowTemplate.DefaultCellStyle.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
-        Me.grdData.RowTemplate.Height = 18
+        Me.grdData.RowTemplate.Height = 22
         Me.grdData.Size = New System.Drawing.Size(238, 112)
         Me.grdData.TabIndex = 0
         '

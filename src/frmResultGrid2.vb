@@ -72,7 +72,7 @@ L0:
         Next row
 
         ' The form height follows the content up to a cap. With header 20, menu 26 and 5 rows of
-        ' 18, H1 is 136 and the form height is 174. When H1 passes 262, the height stays at 300.
+        ' 22, H1 is 156 and the form height is 194. When H1 passes 262, the height stays at 300.
         Dim H1 As Integer = grdData.ColumnHeadersHeight + MenuStrip1.Height
         For row = 0 To g_rgridrow - 1
             H1 = H1 + grdData.Rows(row).Height
