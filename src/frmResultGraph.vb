@@ -479,7 +479,7 @@ ErrorHandler:
         ' The order matters. copymode must be set before Refresh so that pctGraph.Image holds the
         ' fresh bitmap when it is put on the clipboard.
         copymode = 1
-        Me.Refresh()
+        pctGraph.Refresh()
         System.Windows.Forms.Clipboard.SetDataObject(pctGraph.Image)
     End Sub
 
@@ -527,7 +527,7 @@ ErrorHandler:
         ' This redraws into the bitmap, then places it at the page margins, which are in
         ' hundredths of an inch.
         copymode = 1
-        Me.Refresh()
+        pctGraph.Refresh()
         e.Graphics.DrawImage(pctGraph.Image, PageSetting.Margins.Left, PageSetting.Margins.Top)
     End Sub
     '***************************************************************************************
@@ -567,7 +567,7 @@ ErrorHandler:
         ' The bitmap is rendered before the dialog opens, so pctGraph.Image is set when it is
         ' saved.
         copymode = 1
-        Me.Refresh()
+        pctGraph.Refresh()
 
         SaveFileDialog1.Filter = "ビットマップファイル(*.bmp)|*.bmp|すべてのファイル(*.*)|*.*"
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
