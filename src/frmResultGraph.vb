@@ -540,12 +540,7 @@ ErrorHandler:
         dmargin(1) = PageSetting.Margins.Right
         dmargin(2) = PageSetting.Margins.Top
         dmargin(3) = PageSetting.Margins.Bottom
-        ' Hundredths of an inch become tenths of a millimetre, rounded to a whole millimetre. For
-        ' example, 100 gives 25.6, then 25, then 250.
-        PageSetting.Margins.Left = Int(PageSetting.Margins.Left * 0.254 + 0.2) * 10
-        PageSetting.Margins.Right = Int(PageSetting.Margins.Right * 0.254 + 0.2) * 10
-        PageSetting.Margins.Top = Int(PageSetting.Margins.Top * 0.254 + 0.2) * 10
-        PageSetting.Margins.Bottom = Int(PageSetting.Margins.Bottom * 0.254 + 0.2) * 10
+        ' The dialog shows the margins, kept in hundredths of an inch, in the units of the region.
         PageSetupDialog1.PageSettings = PageSetting
         If PageSetupDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
             ' On cancel the original margins are restored from dmargin.

@@ -315,12 +315,7 @@ L0:     grdData.Show()
         Save_Margin(1) = PageSetting.Margins.Right
         Save_Margin(2) = PageSetting.Margins.Top
         Save_Margin(3) = PageSetting.Margins.Bottom
-        ' Margins are in hundredths of an inch. 100 becomes Int(25.4 + 0.2) * 10 = 250, which is
-        ' whole millimetres times ten. Fractions of .8 or more round up.
-        PageSetting.Margins.Left = Int(PageSetting.Margins.Left * 0.254 + 0.2) * 10
-        PageSetting.Margins.Right = Int(PageSetting.Margins.Right * 0.254 + 0.2) * 10
-        PageSetting.Margins.Top = Int(PageSetting.Margins.Top * 0.254 + 0.2) * 10
-        PageSetting.Margins.Bottom = Int(PageSetting.Margins.Bottom * 0.254 + 0.2) * 10
+        ' The dialog shows the margins, kept in hundredths of an inch, in the units of the region.
 
         PageSetupDialog1.PageSettings = PageSetting
 
@@ -426,7 +421,7 @@ L0:     grdData.CurrentCell = grdData.Item(W, H)
         g_frmResultGrid2 = Nothing
     End Sub
 
-    Private Sub grdData_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdData.CellClick
+    Private Sub grdData_CellClick(ByVal sender As System.Object, ByVal e As Object) Handles grdData.CellClick, grdData.RowHeaderMouseClick, grdData.ColumnHeaderMouseClick
         ' A row header click switches to row selection, and a column header click switches to
         ' column selection. A click on a cell keeps the current mode.
         If e.ColumnIndex = -1 Then

@@ -158,12 +158,7 @@ Friend Class frmResultText
         marginw(1) = PageSetting.Margins.Right
         marginw(2) = PageSetting.Margins.Top
         marginw(3) = PageSetting.Margins.Bottom
-        ' Margins are in hundredths of an inch and are turned into tenths of a millimetre, rounded
-        ' down to a whole millimetre: 100 gives 25.4 + 0.2, Int is 25, times 10 is 250.
-        PageSetting.Margins.Left = (Int(PageSetting.Margins.Left * 0.254 + 0.2) * 10)
-        PageSetting.Margins.Right = (Int(PageSetting.Margins.Right * 0.254 + 0.2) * 10)
-        PageSetting.Margins.Top = (Int(PageSetting.Margins.Top * 0.254 + 0.2) * 10)
-        PageSetting.Margins.Bottom = (Int(PageSetting.Margins.Bottom * 0.254 + 0.2) * 10)
+        ' The dialog shows the margins, kept in hundredths of an inch, in the units of the region.
         PageSetupDialog1.PageSettings = PageSetting
         ' On OK the values the dialog wrote back are kept. Otherwise the saved
         ' hundredths-of-an-inch values go back unchanged.
