@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ' The tests share the program's globals and open real windows, so they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

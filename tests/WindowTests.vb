@@ -21,6 +21,12 @@ Public Class WindowTests
         End Try
     End Sub
 
+    Private Sub CloseAll(ByVal f As frmReadLight)
+        If g_frmResultGrid2 IsNot Nothing Then g_frmResultGrid2.Dispose()
+        If g_frmResultGraph IsNot Nothing Then g_frmResultGraph.Dispose()
+        f.Dispose()
+    End Sub
+
     Private Function Analyse(ByVal f As frmReadLight, ByVal text As String) As frmResultGrid2
         f.txtData.Text = text
         f.cmdAnalysis.PerformClick()
@@ -47,9 +53,7 @@ Public Class WindowTests
             g.M_E_Copy.PerformClick()
             Assert.Equal("3" & vbTab & "1.00" & vbCrLf & "5" & vbTab & "1.00" & vbCrLf, Clipboard.GetText())
         Finally
-            g_frmResultGrid2.Dispose()
-            g_frmResultGraph.Dispose()
-            f.Dispose()
+            CloseAll(f)
         End Try
     End Sub
 
@@ -75,9 +79,7 @@ Public Class WindowTests
             Assert.Equal(gr.pctGraph.Size, pic.Size)
             Assert.NotEqual(Color.White.ToArgb(), pic.GetPixel(CInt(pic.Width * 0.1), CInt(pic.Height * 0.9)).ToArgb())
         Finally
-            g_frmResultGrid2.Dispose()
-            g_frmResultGraph.Dispose()
-            f.Dispose()
+            CloseAll(f)
         End Try
     End Sub
 
