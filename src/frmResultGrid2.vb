@@ -421,7 +421,7 @@ L0:     grdData.CurrentCell = grdData.Item(W, H)
         g_frmResultGrid2 = Nothing
     End Sub
 
-    Private Sub grdData_CellClick(ByVal sender As System.Object, ByVal e As Object) Handles grdData.CellClick, grdData.RowHeaderMouseClick, grdData.ColumnHeaderMouseClick
+    Private Sub grdData_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdData.CellClick
         ' A row header click switches to row selection, and a column header click switches to
         ' column selection. A click on a cell keeps the current mode.
         If e.ColumnIndex = -1 Then
@@ -429,5 +429,15 @@ L0:     grdData.CurrentCell = grdData.Item(W, H)
         ElseIf e.RowIndex = -1 Then
             grdData.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect
         End If
+    End Sub
+
+    ' Mono raises no CellClick for a click on a header, so its hit test switches the mode here.
+    Private Sub grdData_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdData.MouseDown
+        Select Case grdData.HitTest(e.X, e.Y).Type
+            Case DataGridViewHitTestType.RowHeader
+                grdData.SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
+            Case DataGridViewHitTestType.ColumnHeader
+                grdData.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect
+        End Select
     End Sub
 End Class
