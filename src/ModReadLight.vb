@@ -174,7 +174,7 @@ Module ModReadLight
     End Function
 
     ''' <summary>
-    ''' The school year a mean difficulty stands for, as set_histogram sets g_histyear: below 1.8
+    ''' The school year a mean difficulty stands for (g_histyear and the Y.Level row): below 1.8
     ''' year 1, below 2.2 year 2, else Int(mean + 1) (3.4 is year 4), at most year 6.
     ''' </summary>
     Function chk_styear(ByVal mean As Double) As Integer
@@ -198,6 +198,7 @@ Module ModReadLight
     ''' </summary>
     Function separate_paragraph(ByVal text As String) As Integer
         Dim lines() As String
+        Dim line As String
         Dim i As Integer
         On Error GoTo ERR0
 
@@ -205,13 +206,14 @@ Module ModReadLight
         ReDim s_paragraph(0)
         lines = Split(Replace(Replace(text & "", vbCrLf, vbLf), vbCr, vbLf), vbLf)
         For i = 0 To UBound(lines)
-            If Trim(Replace(lines(i), vbTab, " ")) <> "" Then
+            line = Trim(Replace(lines(i), vbTab, " "))
+            If line <> "" Then
                 If Len(lines(i)) > G_MAXPARAGRAPH Then
                     g_message = "A paragraph is longer than " & Format(G_MAXPARAGRAPH, "") & " characters.(separate_paragraph)"
                     Return 1
                 End If
                 ReDim Preserve s_paragraph(g_npara)
-                s_paragraph(g_npara) = Trim(Replace(lines(i), vbTab, " "))
+                s_paragraph(g_npara) = line
                 g_npara = g_npara + 1
             End If
         Next
@@ -505,12 +507,6 @@ ERR0:
     Private Function base_form(ByVal w As String) As String
         Dim c As String
         Dim n As Integer
-        If s_irregular Is Nothing Then
-            s_irregular = New Dictionary(Of String, String)
-            For Each pair As String In Split(IRREGULAR_FORMS, " ")
-                s_irregular(Left(pair, InStr(pair, "=") - 1)) = Mid(pair, InStr(pair, "=") + 1)
-            Next
-        End If
         ' An irregular form goes to its base first, so that "is" meets the "be" of an idiom.
         If s_irregular.ContainsKey(w) AndAlso s_wdic.ContainsKey(s_irregular(w)) Then Return s_irregular(w)
         If s_wdic.ContainsKey(w) Then Return w
@@ -693,6 +689,10 @@ ERR0:
             End If
             If Not s_wdic.ContainsKey(LCase(w)) Then s_wdic.Add(LCase(w), level)
         Next
+        s_irregular = New Dictionary(Of String, String)
+        For Each pair As String In Split(IRREGULAR_FORMS, " ")
+            s_irregular(Left(pair, InStr(pair, "=") - 1)) = Mid(pair, InStr(pair, "=") + 1)
+        Next
         Return 0
     End Function
 
@@ -754,20 +754,13 @@ ERR0:
     ''' difficulty bin 0 to 7; each year's shares add up to 1.
     ''' </summary>
     Function read_deffreq_light() As Integer
-        Dim shares()() As Double = {
-            New Double() {0.25, 0.45, 0.2, 0.08, 0.02, 0, 0, 0},
-            New Double() {0.08, 0.3, 0.35, 0.18, 0.07, 0.02, 0, 0},
-            New Double() {0.03, 0.15, 0.3, 0.3, 0.15, 0.05, 0.02, 0},
-            New Double() {0.01, 0.07, 0.18, 0.3, 0.26, 0.12, 0.05, 0.01},
-            New Double() {0, 0.03, 0.1, 0.2, 0.3, 0.22, 0.11, 0.04},
-            New Double() {0, 0.01, 0.05, 0.14, 0.25, 0.28, 0.18, 0.09}}
-        Dim y, b As Integer
-        ReDim g_senfreq(5, 7)
-        For y = 0 To 5
-            For b = 0 To 7
-                g_senfreq(y, b) = shares(y)(b)
-            Next
-        Next
+        g_senfreq = New Double(,) {
+            {0.25, 0.45, 0.2, 0.08, 0.02, 0, 0, 0},
+            {0.08, 0.3, 0.35, 0.18, 0.07, 0.02, 0, 0},
+            {0.03, 0.15, 0.3, 0.3, 0.15, 0.05, 0.02, 0},
+            {0.01, 0.07, 0.18, 0.3, 0.26, 0.12, 0.05, 0.01},
+            {0, 0.03, 0.1, 0.2, 0.3, 0.22, 0.11, 0.04},
+            {0, 0.01, 0.05, 0.14, 0.25, 0.28, 0.18, 0.09}}
         Return 0
     End Function
 

@@ -408,14 +408,7 @@ ERR0:
         g_histvarselect = varno
         ' A mean below 1.8 gives 1 and below 2.2 gives 2. Otherwise the result is Int(mean + 1),
         ' so a mean of 3.4 gives 4, and at most 6, the last year of g_senfreq.
-        If mean_myval < 1.8 Then
-            g_histyear = 1
-        ElseIf mean_myval < 2.2 Then
-            g_histyear = 2
-        Else
-            g_histyear = Int(mean_myval + 1)
-        End If
-        If g_histyear > 6 Then g_histyear = 6
+        g_histyear = chk_styear(mean_myval)
         If Not IsNothing(g_frmResultGraph) Then
             g_frmResultGraph.Dispose()
         End If
