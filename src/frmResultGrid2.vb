@@ -432,12 +432,18 @@ L0:     grdData.CurrentCell = grdData.Item(W, H)
     End Sub
 
     ' Mono raises no CellClick for a click on a header, so its hit test switches the mode here.
+    ' Mono keeps the cells selected under the old mode, so a switch drops them first.
     Private Sub grdData_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles grdData.MouseDown
+        Dim mode As DataGridViewSelectionMode = grdData.SelectionMode
         Select Case grdData.HitTest(e.X, e.Y).Type
             Case DataGridViewHitTestType.RowHeader
-                grdData.SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
+                mode = DataGridViewSelectionMode.RowHeaderSelect
             Case DataGridViewHitTestType.ColumnHeader
-                grdData.SelectionMode = DataGridViewSelectionMode.ColumnHeaderSelect
+                mode = DataGridViewSelectionMode.ColumnHeaderSelect
         End Select
+        If grdData.SelectionMode <> mode Then
+            grdData.ClearSelection()
+            grdData.SelectionMode = mode
+        End If
     End Sub
 End Class

@@ -52,9 +52,27 @@ Public Class WindowTests
             g.grdData.Item(1, 0).Selected = True
             g.M_E_Copy.PerformClick()
             Assert.Equal("3" & vbTab & "1.00" & vbCrLf & "5" & vbTab & "1.00" & vbCrLf, Clipboard.GetText())
+
+            ' A click on a row header after a column header copies just that row, and the other way round.
+            ClickHeader(g.grdData, 1, -1)
+            ClickHeader(g.grdData, -1, 1)
+            g.M_E_Copy.PerformClick()
+            Assert.Equal(g.grdData.Item(0, 1).Value & vbTab & "5" & vbTab & "1.00" & vbTab & "1.00" & vbTab & "0.00" & vbTab & "It is a big dog." & vbCrLf, Clipboard.GetText())
+            ClickHeader(g.grdData, 1, -1)
+            g.M_E_Copy.PerformClick()
+            Assert.Equal("3" & vbCrLf & "5" & vbCrLf & "4.00" & vbCrLf & vbCrLf, Clipboard.GetText())
         Finally
             CloseAll(f)
         End Try
+    End Sub
+
+    ''' <summary>A left click on the header of a column (row -1) or of a row (column -1).</summary>
+    Private Sub ClickHeader(ByVal grid As DataGridView, ByVal col As Integer, ByVal row As Integer)
+        Dim r As Rectangle = grid.GetCellDisplayRectangle(col, row, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+        For Each name As String In New String() {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+            GetType(DataGridView).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {e})
+        Next
     End Sub
 
     <Fact>
