@@ -36,8 +36,8 @@ Module Mutil
 
     ' 01-02 ガンマ関数
     Function gamma(ByRef x As Double) As Double
-        ' A whole x starts the product from 1. A fractional part from g_err0 up to one half starts
-        ' it from √π, which is gamma of one half. Negative x and larger fractional parts return
+        ' A whole x starts the product from 1. A fractional part of one half, within g_err0, starts
+        ' it from √π, which is gamma of one half. Negative x and other fractional parts return
         ' G_DATAERROR.
         On Error GoTo Ln0
         Dim ds As Double
@@ -51,7 +51,7 @@ Module Mutil
         dx = x - Int(x)
         If dx = 0 Then
             ds = 1
-        ElseIf dx <= 0.5 + g_err0 And dx >= g_err0 Then
+        ElseIf Math.Abs(dx - 0.5) <= g_err0 Then
             ds = 1.7724538509055743
         Else
             gamma = G_DATAERROR
@@ -1870,7 +1870,8 @@ Ln0:
         ' space. sp is reset, so each call starts on an empty stack. For binary operators the
         ' first value popped is the right operand, so "8 2 /" gives 4. IVAL pushes i, and DIFF
         ' with i > 0 pushes Stat.gs_data(i - 1, 1). Any other token goes through Val, so an
-        ' unknown name counts as 0.
+        ' unknown name counts as 0. An operator short of operands, an empty formula and the "?"
+        ' that factor writes for a missing ")" return G_DATAERROR.
         On Error GoTo Ln0
         Dim p As Integer
         Dim sw As Integer
@@ -2019,9 +2020,11 @@ Ln0:
                     sw = push(d2)
                 End If
             End If
+            If sw <> 0 Or op = "?" Then GoTo Ln0
             p = InStr(1, b, " ")
         End While
         sw = pop(d2)
+        If sw <> 0 Then GoTo Ln0
         valexp2 = d2
 
         Exit Function

@@ -4,7 +4,7 @@ Partial Module ModData
     Public g_maxidicstring As Integer
 
     ''' <summary>
-    ''' Fills the shared idicstring table with 1,053 entries and sets g_maxidicstring to that count.
+    ''' Fills the shared idicstring table with 1,054 entries and sets g_maxidicstring to that count.
     ''' The levels used across the table are 1.00, 2.00, 3.00, 4.00, 5.00 and 7.00. Entries follow
     ''' no alphabetical or level order. Shorter phrases sit beside longer ones that begin the same
     ''' way, such as "no more", "no more than" and "no more * than". Code that reads the table
@@ -12,13 +12,13 @@ Partial Module ModData
     ''' </summary>
     Public Sub set_idicstring()
 
-        ' This count must equal the number of assignments below, which run from index 0 to 1052.
+        ' This count must equal the number of assignments below, which run from index 0 to 1053.
         ' If an entry is added without raising it, the new index lies past the array's upper bound
         ' and the assignment throws IndexOutOfRangeException. If an entry is removed without
         ' lowering it, the last element is left as Nothing.
-        g_maxidicstring = 1053
-        ' A Visual Basic array bound is the inclusive upper index, so 1053 - 1 = 1052 gives 1053
-        ' slots, indexes 0 through 1052. ReDim without Preserve drops whatever the array held, so
+        g_maxidicstring = 1054
+        ' A Visual Basic array bound is the inclusive upper index, so 1054 - 1 = 1053 gives 1054
+        ' slots, indexes 0 through 1053. ReDim without Preserve drops whatever the array held, so
         ' every call rebuilds the whole table rather than appending to it.
         ReDim idicstring(g_maxidicstring - 1)
 
@@ -645,7 +645,7 @@ Partial Module ModData
         idicstring(593) = "7.00,all but"
         idicstring(594) = "2.00,be worth"
         idicstring(595) = "7.00,well off"
-        idicstring(596) = "7.00,in detail be free from"
+        idicstring(596) = "7.00,in detail"
         idicstring(597) = "7.00,be eager to"
         idicstring(598) = "7.00,what is called"
         idicstring(599) = "4.00,up and down"
@@ -1104,9 +1104,10 @@ Partial Module ModData
         idicstring(1049) = "7.00,be fit for"
         idicstring(1050) = "7.00,in the way"
         idicstring(1051) = "7.00,be anxious about"
-        ' The last index must be g_maxidicstring - 1, here 1052. An entry added after this line
+        ' The last index must be g_maxidicstring - 1, here 1053. An entry added after this line
         ' needs the count raised first.
         idicstring(1052) = "7.00,it is about time"
+        idicstring(1053) = "7.00,be free from"
     End Sub
 
 End Module

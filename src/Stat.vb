@@ -583,9 +583,9 @@ ErrorHandler:
         Dim number As Integer
         Dim ind() As Integer
 
-        ' Reads grid rows 1 to g_rgridrow - 1 of column obs. Blank and "*" values are not counted
-        ' as categories. There are 101 slots at most.
-        row = g_rgridrow - 1
+        ' Reads grid rows 1 to g_rgridrow of column obs. Blank and "*" values are not counted as
+        ' categories. There are 101 slots at most.
+        row = g_rgridrow
         number = 0
         For i = 0 To row - 1
             flag = 0

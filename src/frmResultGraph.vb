@@ -308,7 +308,7 @@ Friend Class frmResultGraph
             Select Case graph_percent
                 Case 0
                 Case 1
-                    gimage.DrawString(Format(fx + pdiv * i, formatflag) & "%", myfont, mysbrush, mygx, mygy)
+                    If g_resgraphcol = 1 Then gimage.DrawString(Format(fx + pdiv * i, formatflag) & "%", myfont, mysbrush, mygx, mygy)
             End Select
         Next i
         'Draw Notes
@@ -426,6 +426,7 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
+        If Not IsNothing(myfont) Then myfont.Dispose()
         myfont = New System.Drawing.Font(font_name, font_size, font_style)
         'pctGraph
         pctGraph.Left = 0
@@ -465,7 +466,10 @@ ErrorHandler:
         ' brush colour unchanged.
         Dim mybrush As New System.Drawing.SolidBrush(System.Drawing.Color.White)
         gimage.FillRectangle(mybrush, 0, 0, pctGraph.Width, pctGraph.Height)
+        mybrush.Dispose()
         ret = disp_histgram() 'Draw Graph
+        ' A Graphics made for the bitmap is released once the graph is drawn into it.
+        If gimage IsNot e.Graphics Then gimage.Dispose()
         If ret = 1 Then
             Exit Sub
         End If

@@ -39,10 +39,10 @@ Friend Class frmResultGrid2
         For col = 0 To grdData.ColumnCount - 1
             grdData.Columns(col).SortMode = DataGridViewColumnSortMode.Programmatic
         Next
-        grdData.Top = 0
+        grdData.Top = MenuStrip1.Height
         grdData.Left = 0
         grdData.Width = Me.ClientRectangle.Width
-        grdData.Height = Me.ClientRectangle.Height
+        grdData.Height = Me.ClientRectangle.Height - MenuStrip1.Height
 L0:
     End Sub
     
@@ -106,12 +106,14 @@ L0:     grdData.Show()
         If g_loadedit = 1 Then
             'ウィンドウ条件モーダル
             H = grdData.RowHeadersWidth
-            For i As Integer = 0 To 4
+            For i As Integer = 0 To grdData.ColumnCount - 2
                 H = H + grdData.Columns(i).Width
             Next
-            ' Column 5 takes whatever width is left after the row headers and columns 0 to 4, less
-            ' 20 pixels. This needs at least six columns, and there is no error handler here.
-            grdData.Columns(5).Width = (grdData.Width) - (H + 20)
+            ' The last column takes whatever width is left after the row headers and the other
+            ' columns, less 20 pixels, but no less than its minimum width.
+            With grdData.Columns(grdData.ColumnCount - 1)
+                .Width = Math.Max(.MinimumWidth, (grdData.Width) - (H + 20))
+            End With
         End If
     End Sub
 
@@ -223,13 +225,13 @@ L0:
                 End If
             Next col
         Next row
-        For col = 1 To n
-            grdData.Columns(col - 1).HeaderCell.Value = x1(0, col)
+        For col = 1 To m
+            grdData.Columns(col - 1).HeaderCell.Value = x1(col, 0)
         Next col
-        For row = 1 To m
-            grdData.Rows(row - 1).HeaderCell.Value = x1(row, 0)
-            For col = 1 To n
-                grdData.Item(col - 1, row - 1).Value = x2(row, col)
+        For row = 1 To n
+            grdData.Rows(row - 1).HeaderCell.Value = x1(0, row)
+            For col = 1 To m
+                grdData.Item(col - 1, row - 1).Value = x2(col, row)
             Next col
         Next row
         set_grsize(0)
@@ -303,6 +305,8 @@ L0:     grdData.Show()
             StrPrint = dgv_gridtotext(grdData)
 
         End If
+        PrintFont.Dispose()
+        strForme.Dispose()
 
     End Sub
 

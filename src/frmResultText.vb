@@ -148,6 +148,8 @@ Friend Class frmResultText
             ' The full text is restored so that a later print starts from the first page.
             StrPrint = txtData.Text
         End If
+        printFont.Dispose()
+        sfFormat.Dispose()
     End Sub
 
     Private Sub M_F_PSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles M_F_PSetup.Click

@@ -40,6 +40,9 @@ Public Class MutilTests
         ' Unknown names, and DIFF when i = 0, read as 0.
         Assert.Equal(3.0, valexp2(0, "FOO 3 + "), 12)
         Assert.Equal(0.0, valexp2(0, "DIFF "), 12)
+        ' An operator short of an operand, or a missing ")", is an error and not a number.
+        Assert.Equal(G_DATAERROR, valexp2(0, set_exp("2+")))
+        Assert.Equal(G_DATAERROR, valexp2(0, set_exp("(2+3")))
     End Sub
 
     <Fact>
@@ -294,6 +297,10 @@ Public Class MutilTests
         Assert.Equal(1.0, comb(4, 0))
         Assert.Equal(1.0, comb(4, 4))
         Assert.Equal(-1.0, comb(2, 3))
+        ' gamma takes whole numbers and halves only: 3! = 6, 1.5 * 0.5 * sqrt(pi) = 1.329340.
+        Assert.Equal(6.0, gamma(4.0), 12)
+        Assert.Equal(1.32934, gamma(2.5), 6)
+        Assert.Equal(G_DATAERROR, gamma(1.3))
     End Sub
 
 End Class

@@ -14,7 +14,7 @@ Public Class StartTests
         Try
             Assert.True(f.Visible)
             Assert.Equal("Warning!(frmReadLight)", g_message)
-            Assert.Equal(1053, g_maxidicstring)
+            Assert.Equal(1054, g_maxidicstring)
             Assert.True(g_maxwdicstring > 0 And g_maxadicstring > 0)
             Assert.Equal(g_regtext(0), g_txteval1)
             Assert.Equal(g_regtrans(0), g_txteval2)

@@ -148,6 +148,11 @@ Public Class StatTests
         Assert.Equal(New Object() {"a-X", "b-X"}, gs_varname)
         Assert.Equal(New String() {"1", "3"}, Column(0))
         Assert.Equal(New String() {"5", "9"}, Column(1))
+        ' The categories of a grid column take its last row too.
+        cells(6, 1) = "c"
+        LoadGrid(cells, 1, 2)
+        Assert.Equal(0, stat_getcategory(1))
+        Assert.Equal(New Object() {"a", "b", "c"}, gs_catname1)
     End Sub
 
     <Fact>

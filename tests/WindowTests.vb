@@ -61,6 +61,20 @@ Public Class WindowTests
             ClickHeader(g.grdData, 1, -1)
             g.M_E_Copy.PerformClick()
             Assert.Equal("3" & vbCrLf & "5" & vbCrLf & "4.00" & vbCrLf & vbCrLf, Clipboard.GetText())
+
+            ' A narrow window keeps the last column at its minimum width.
+            g.Width = 250
+            ' Transposing turns the 4 rows of 6 columns into 6 rows of 4 columns, below the menu.
+            Dim diff2 As Object = g.grdData.Item(0, 1).Value
+            g.M_E_eXchange_Click(Nothing, Nothing)
+            Assert.Equal(4, g.grdData.ColumnCount)
+            Assert.Equal(6, g.grdData.RowCount)
+            Assert.Equal("2", g.grdData.Columns(1).HeaderCell.Value)
+            Assert.Equal("Words/S", g.grdData.Rows(1).HeaderCell.Value)
+            Assert.Equal("5", g.grdData.Item(1, 1).Value)
+            Assert.Equal(diff2, g.grdData.Item(1, 0).Value)
+            Assert.Equal(g.MenuStrip1.Height, g.grdData.Top)
+            g.Width = 400
         Finally
             CloseAll(f)
         End Try
