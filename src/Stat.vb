@@ -3,7 +3,7 @@ Module Stat
 #Region " 宣言 "
 
     ''' <summary>
-    ''' var1 and std1 divide by n, while var2 and std2 divide by n - 1. -9.99999999E+99 marks a
+    ''' var1 and std1 divide by n, while var2 and std2 divide by n - 1. G_DATAERROR marks a
     ''' value that could not be computed.
     ''' </summary>
     Public Structure StatPrim
@@ -857,11 +857,11 @@ ErrorHandler:
             ' 2/3.
             var1 = temp2 / temp - mean ^ 2
             std1 = var1 ^ 0.5
-            ' With one value the unbiased variance has no meaning, so -9.99999999E+99 is stored as
+            ' With one value the unbiased variance has no meaning, so G_DATAERROR is stored as
             ' the "not computable" value that the other routines also use.
             If temp = 1 Then
-                var2 = -9.99999999E+99
-                std2 = -9.99999999E+99
+                var2 = G_DATAERROR
+                std2 = G_DATAERROR
             Else
                 ' Rescales to the n - 1 divisor. For 1, 2, 3 this is 2/3 * 3/2 = 1.
                 var2 = var1 * temp / (temp - 1)
@@ -883,8 +883,8 @@ ErrorHandler:
             ' A constant column has std1 = 0, and the standardised moments would divide by zero,
             ' so they get the sentinel instead.
             If std1 = 0 Then
-                skew = -9.99999999E+99
-                kurt = -9.99999999E+99
+                skew = G_DATAERROR
+                kurt = G_DATAERROR
             Else
                 For i = 0 To gs_recnumber(j) - 1
                     temp1 = temp1 + ((gs_data(i, j) - mean) / std1) ^ 3
@@ -962,7 +962,7 @@ ErrorHandler:
                 ' 3: 14/2 - 4*3/2 = 1.
                 temp4 = temp1 / (temp2 - 1) - (temp3 ^ 2) * temp2 / (temp2 - 1)
             Else
-                temp4 = -9.99999999E+99
+                temp4 = G_DATAERROR
             End If
 
             '平均と分散は配列の中に入っている　表示は前もって選択する

@@ -181,11 +181,11 @@ Friend Class frmResultGraph
         End If
         pdiv = gs_div
         pmax = maxx
-        ' In axis mode 1 the stored step and top are used. -9.99999999E+99 means not set.
+        ' In axis mode 1 the stored step and top are used. G_DATAERROR means not set.
         ' Subtracting 2 * g_err0 from the top keeps the loop below from going one step past it.
         If gs_axismode = 1 Then
-            If gs_width(1) <> -9.99999999E+99 Then pdiv = gs_width(1)
-            If gs_last(1) <> -9.99999999E+99 Then pmax = gs_last(1) - 2 * g_err0
+            If gs_width(1) <> G_DATAERROR Then pdiv = gs_width(1)
+            If gs_last(1) <> G_DATAERROR Then pmax = gs_last(1) - 2 * g_err0
         End If
         pwidth = 0
         p0 = 0.0#
@@ -582,7 +582,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         ' This reports that the file could not be written and keeps the window open.
-        MsgBox(fname & "に書き込めません", 48)
+        MsgBox(fname & "に書き込めません", MsgBoxStyle.Exclamation)
         Exit Sub
     End Sub
     '***************************************************************************************

@@ -408,8 +408,8 @@ L0:
                 ' Text that is not numeric is left as displayed. The format is always applied to
                 ' the stored value, so repeated calls do not compound.
                 If IsNumeric(g_rgriddata(Xrow, Xcol)) = True Then
-                    ' The value -9.99999999E+99 is shown as an empty cell.
-                    If CDbl(g_rgriddata(Xrow, Xcol)) = -9.99999999E+99 Then
+                    ' The value G_DATAERROR is shown as an empty cell.
+                    If CDbl(g_rgriddata(Xrow, Xcol)) = G_DATAERROR Then
                         grdData.Item(Xcol - 1, Xrow - 1).Value = ""
                     Else
                         grdData.Item(Xcol - 1, Xrow - 1).Value = Format(CDbl(g_rgriddata(Xrow, Xcol)), st)

@@ -124,7 +124,7 @@ Public Class StatTests
         Assert.Equal(0, stat_mean())
         Assert.Equal(1, gs_no(0))
         Assert.Equal(5.0, gs_mean(0), 12)
-        Assert.Equal(-9.99999999E+99, gs_var(0))
+        Assert.Equal(G_DATAERROR, gs_var(0))
     End Sub
 
     <Fact>
@@ -186,10 +186,10 @@ Public Class StatTests
         ' One value: no unbiased variance, and zero spread gives no skew or kurtosis.
         p = gs_prim(2)
         Assert.Equal(5.0, p.median, 12)
-        Assert.Equal(-9.99999999E+99, p.var2)
-        Assert.Equal(-9.99999999E+99, p.std2)
-        Assert.Equal(-9.99999999E+99, p.skew)
-        Assert.Equal(-9.99999999E+99, p.kurt)
+        Assert.Equal(G_DATAERROR, p.var2)
+        Assert.Equal(G_DATAERROR, p.std2)
+        Assert.Equal(G_DATAERROR, p.skew)
+        Assert.Equal(G_DATAERROR, p.kurt)
     End Sub
 
     <Fact>
