@@ -218,7 +218,7 @@ Ln3:
         'Jacobi法による反復計算
         loop_num = 0
         ' At most ten rotations are made per off-diagonal pair; col = 3 allows 30.
-        n = CInt(10 * (col * col - col) / 2)
+        n = 10 * (col * col - col) / 2
         For j = 0 To n - 1
             'careに非対角成分の絶対値の最大値を求める
             x = 0
@@ -1196,7 +1196,6 @@ Ln0:
         ' normal approximation of log(1 - W). data is left unchanged, since only the copy dx is
         ' sorted. Returns G_DATAERROR when n <= 1 or the sort fails.
         On Error GoTo Ln1
-        Dim u0 As Double
         Dim dm As Double
         Dim du As Double
         Dim st As Double
@@ -1283,9 +1282,8 @@ Ln0:
         Exit Function
 
 Ln1:
-        u0 = G_DATAERROR
         g_message = "確率が求まりません。(psw_data)"
-        psw_data = u0
+        psw_data = G_DATAERROR
     End Function
 
     ''' <summary>
@@ -1662,7 +1660,6 @@ Ln0:
         Dim j As Integer
         Dim cnt As Integer
         Dim sw As Integer
-        Dim s As String
 
         op_number = 15
         ReDim op(op_number)
@@ -2067,7 +2064,6 @@ Ln0:
         ' Spaces are removed first so add0 sees "(" and "-" side by side. Upper case is applied
         ' next so function names match the table in readstr.
         On Error GoTo Ln0
-        Dim s2 As String
         Dim s1 As String
         s1 = st
         s1 = DelSpace(s1)
@@ -2077,9 +2073,8 @@ Ln0:
         set_exp = s1
         Exit Function
 Ln0:
-        s2 = ""
         g_message = "数式評価に問題があります。(set_exp)"
-        set_exp = s2
+        set_exp = ""
     End Function
 
     ''' <summary>

@@ -626,9 +626,6 @@ ERR0:
             param(0) = Val(st)
         End If
 
-        Dim ret As Double = param(1)      'MOD START 11/06 2002
-        Dim stt As Double = ret          'MOD  END 11/06 2002
-
     End Sub
 
     Private Function set_formula() As Integer

@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports VB = Microsoft.VisualBasic
-
 ''' <summary>
 ''' Results graph window. All drawing is done in a 1000 x 1000 virtual space that is scaled to the
 ''' picture box, so the graph follows the window size.
@@ -233,13 +231,13 @@ Friend Class frmResultGraph
             vx1 = mint + 0.5
             ' The year is 1-based, so hyear - 1 is the first index. With the Y.Up and Y.Down
             ' limits it runs 0..5.
-            vy1 = g_senfreq(g_histyear + addyear - 1, CInt(Int(mint))) * sratio
+            vy1 = g_senfreq(g_histyear + addyear - 1, Int(mint)) * sratio
             hyear = g_histyear + addyear
             ' ndata - 1 segments join the ndata centre points. Each end point becomes the next
             ' start.
             For i = 1 To ndata - 1
                 vx = mint + 0.5 + i
-                vy = g_senfreq(hyear - 1, CInt(Int(mint) + i)) * sratio
+                vy = g_senfreq(hyear - 1, Int(mint) + i) * sratio
                 px1 = (vx1 - mint) / (maxt - mint) * (pscale - 100.0#) + 100.0#
                 py1 = 900.0# - vy1 / p1 * 800.0#
                 px2 = (vx - mint) / (maxt - mint) * (pscale - 100.0#) + 100.0#
@@ -355,7 +353,7 @@ ErrorHandler:
     Private Function gtextwidth(ByVal st As String, ByVal fs As Double) As Double
         ' The width is estimated as the LenGB count times half the font height. The font is
         ' disposed before return.
-        Dim sgth As New System.Drawing.Font("ＭＳ ゴシック", CType(fs, Single))
+        Dim sgth As New System.Drawing.Font("ＭＳ ゴシック", fs)
         Dim lena As Integer
         lena = LenGB(st)
         gtextwidth = lena * sgth.Height / 2.0#

@@ -19,9 +19,7 @@ Friend Class frmResultGrid2
             grdData.Columns(col).Width = w
         Next
         grdData.AutoResizeRowHeadersWidth(DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders)
-        Dim w1 As Integer = grdData.RowHeadersWidth
-        Dim W2 As Integer
-        W2 = w1
+        Dim W2 As Integer = grdData.RowHeadersWidth
         For col = 0 To ModReadLight.g_rgridcol - 1
             W2 = W2 + grdData.Columns(col).Width
         Next col
