@@ -121,33 +121,33 @@ ERR0:
     End Sub
 
     Private Sub cmdPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPaste.Click
-        Dim [cstr] As String
+        Dim st As String
         Dim iData As IDataObject
-        [cstr] = ""
+        st = ""
 
         ' Replaces the whole box. When the clipboard holds no text, the box is cleared.
         iData = Clipboard.GetDataObject
         If iData.GetDataPresent(DataFormats.Text) Then
-            [cstr] = iData.GetData(DataFormats.Text).ToString()
+            st = iData.GetData(DataFormats.Text).ToString()
         End If
-        txtData.Text = [cstr]
+        txtData.Text = st
 
     End Sub
 
 
     Private Sub cmdResult_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResult.Click
         Dim rest As Integer
-        Dim [cstr] As String
+        Dim st As String
 
         On Error GoTo ERR0
 
         g_message = "Warning!(cmdResult)"
 
         ' A selection, when present, is scored instead of the whole text.
-        [cstr] = txtData.SelectedText
+        st = txtData.SelectedText
 
-        If [cstr] <> "" Then
-            rest = separate_paragraph([cstr])
+        If st <> "" Then
+            rest = separate_paragraph(st)
         Else
             rest = separate_paragraph(txtData.Text)
         End If
@@ -200,15 +200,15 @@ ERR0:
 
     Private Sub cmdAnalysis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAnalysis.Click
         Dim rest As Integer
-        Dim [cstr] As String
+        Dim st As String
         On Error GoTo ERR0
 
         g_message = "Warning!(cmdAnalysis)"
 
-        [cstr] = txtData.SelectedText
+        st = txtData.SelectedText
 
-        If [cstr] <> "" Then
-            rest = separate_paragraph([cstr])
+        If st <> "" Then
+            rest = separate_paragraph(st)
         Else
             rest = separate_paragraph(txtData.Text)
         End If
@@ -268,6 +268,7 @@ ERR0:
 
     Private Function set_resgrid() As Integer
         Dim retcode As Integer
+        Dim totalwidth As Integer
         Dim i, j As Integer
         Dim nsent As Integer
         Dim sword As Double
@@ -343,12 +344,12 @@ ERR0:
         g_frmResultGrid2.grdData.RowHeadersWidth = 70
         ' The row header of 70 plus five columns of 65 makes 395. The last column takes the rest
         ' of the grid width less 20.
-        retcode = 70
+        totalwidth = 70
         For i = 0 To 4
             g_frmResultGrid2.grdData.Columns(i).Width = 65
-            retcode = retcode + 65
+            totalwidth = totalwidth + 65
         Next
-        g_frmResultGrid2.grdData.Columns(5).Width = g_frmResultGrid2.grdData.Width - retcode - 20
+        g_frmResultGrid2.grdData.Columns(5).Width = g_frmResultGrid2.grdData.Width - totalwidth - 20
 
         Return 0
 
@@ -631,7 +632,7 @@ ERR0:
     Private Function set_formula() As Integer
         Dim ptr As Integer
         Dim i As Integer
-        Dim st, rest As String
+        Dim st, curterm As String
 
         On Error GoTo ERR0
         ' Terms left out of the formula keep a weight of 0.
@@ -670,9 +671,9 @@ ERR0:
             ' The remainder keeps its leading sign, so every term passed to set_param2 carries its
             ' own sign.
             Do While ptr > 0
-                rest = SLeft(st, ptr - 1)
+                curterm = SLeft(st, ptr - 1)
                 '次の要素を実行
-                Call set_param2(rest)
+                Call set_param2(curterm)
 
                 '次をセット
                 st = SRight(st, Len(st) - ptr + 1)
