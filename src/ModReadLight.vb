@@ -374,7 +374,7 @@ ERR0:
 
     Private Function change_text(ByVal st As String) As String
         Dim i, j As Integer
-        Dim c, w, rest As String
+        Dim c, w, result As String
         Dim tokens() As String
 
         st = Replace(Replace(st & "", ChrW(&H2019), "'"), ChrW(&H2018), "'")
@@ -382,7 +382,7 @@ ERR0:
             st = Replace(st, c, " ")
         Next
         tokens = Split(st, " ")
-        rest = ""
+        result = ""
         For j = 0 To UBound(tokens)
             w = tokens(j)
             Do While Left(w, 1) = "'"
@@ -397,25 +397,25 @@ ERR0:
             Loop
             w = expand_contraction(w)
             If s_abbdic.Contains(w) Then
-                rest = rest & " " & w & " "
+                result = result & " " & w & " "
             Else
                 ' Marks are set apart, but a "." or "," between two digits stays in its number.
                 For i = 1 To Len(w)
                     c = Mid(w, i, 1)
                     If InStr(".,;:!?-/" & ChrW(&H2014) & ChrW(&H2013) & ChrW(&H2026), c) > 0 Then
                         If (c = "." Or c = ",") AndAlso i > 1 AndAlso Char.IsDigit(Mid(w, i - 1, 1) & " ", 0) AndAlso Char.IsDigit(Mid(w, i + 1, 1) & " ", 0) Then
-                            rest = rest & c
+                            result = result & c
                         Else
-                            rest = rest & " " & c & " "
+                            result = result & " " & c & " "
                         End If
                     Else
-                        rest = rest & c
+                        result = result & c
                     End If
                 Next
-                rest = rest & " "
+                result = result & " "
             End If
         Next
-        Return squeeze_spaces(rest)
+        Return squeeze_spaces(result)
     End Function
 
     ''' <summary>
